@@ -52,8 +52,8 @@ Imports System.Configuration.Install
 
         Dim origdb, olddb, newdb As String
 
-        Dim virtualStore As String = "C:\Users\" + _
-                System.Environment.UserName() + "\AppData\Local\VirtualStore\Program Files\TorreRex\CleanersMate\Data\cleanersmate.mdb"
+        Dim virtualStore As String = _
+                System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\VirtualStore\Program Files\TorreRex\CleanersMate\Data\cleanersmate.mdb"
 
         ' The VirtualStore copy holds the user's writes redirected from Program Files, so when it
         ' exists it is used in place of the Program Files file.

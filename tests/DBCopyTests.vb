@@ -2,10 +2,10 @@
 Public Class DBCopyTests
     Const OldDb = "/TorreRex/CleanersMate/Data/cleanersmate.mdb"
     Const NewData = "/usr/share/CleanersMate/Data/"
-    ReadOnly VirtualStore As String = "'C:\Users\" & Environment.UserName & "\AppData\Local\VirtualStore\Program Files\TorreRex\CleanersMate\Data\cleanersmate.mdb'"
+    ReadOnly VirtualStore As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "/VirtualStore/"
 
     Public Sub New()
-        Run("rm", "-rf /TorreRex /usr/share/CleanersMate C: " & VirtualStore)
+        Run("rm", "-rf /TorreRex /usr/share/CleanersMate " & VirtualStore)
         Write(OldDb, "old")
     End Sub
 
@@ -33,9 +33,7 @@ Public Class DBCopyTests
 
     <Fact>
     Public Sub InstallPrefersTheVirtualStoreCopy()
-        ' File.Exists reads the literal name in the working folder, File.Copy the folders under C:.
-        Run("touch", VirtualStore)
-        Write(VirtualStore.Trim("'"c), "store")
+        Write(VirtualStore & "Program Files/TorreRex/CleanersMate/Data/cleanersmate.mdb", "store")
         Install()
         Assert.Equal("store", File.ReadAllText(NewData & "origdb.mdb"))
     End Sub
